@@ -14,11 +14,13 @@ Public Class FormMainTests
         Dim file As String = Path.Combine(folder, name)
         Dim random As New Random(7)
         Using image As New Bitmap(width, height)
-            For y As Integer = 0 To If(noise, height - 1, -1)
-                For x As Integer = 0 To width - 1
-                    image.SetPixel(x, y, Color.FromArgb(random.Next(256), random.Next(256), random.Next(256)))
+            If noise Then
+                For y As Integer = 0 To height - 1
+                    For x As Integer = 0 To width - 1
+                        image.SetPixel(x, y, Color.FromArgb(random.Next(256), random.Next(256), random.Next(256)))
+                    Next
                 Next
-            Next
+            End If
             image.Save(file, ImageFormat.Png)
         End Using
         Return file
@@ -94,7 +96,7 @@ Public Class FormMainTests
         Dim small As String = Picture(folder, "small.png", 40, 30)
         Environment.SetEnvironmentVariable("OSFULLNAME", Nothing)
         Assert.Equal({"Error"}, Apply(small))
-        Environment.SetEnvironmentVariable("OSFULLNAME", "Microsoft Windows 7 Professional")
+        Environment.SetEnvironmentVariable("OSFULLNAME", Windows7)
         Assert.Equal({"No File Selected"}, Apply(" ", DialogResult.No))
         Assert.Equal({"Error - File Not Found"}, Apply(Path.Combine(folder, "missing.png")))
         Assert.Equal({"Error - File Too Large"}, Apply(Picture(folder, "noise.png", 800, 800, noise:=True)))

@@ -12,6 +12,7 @@ Friend Module Sandbox
     Friend ReadOnly Run As String = Path.Combine(Path.GetTempPath(), "LogonBackgroundChanger.Tests-" & Path.GetRandomFileName())
     Friend Const BackgroundKey As String = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Authentication\LogonUI\Background"
     Friend Const ChangerKey As String = "HKEY_LOCAL_MACHINE\SOFTWARE\LogonBackgroundChanger"
+    Friend Const Windows7 As String = "Microsoft Windows 7 Professional"
     Private Folder As String
 
     Sub New()
@@ -24,7 +25,7 @@ Friend Module Sandbox
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
         Folder = Path.Combine(Run, Path.GetRandomFileName())
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Folder, "Windows")).FullName
-        Environment.SetEnvironmentVariable("OSFULLNAME", "Microsoft Windows 7 Professional")
+        Environment.SetEnvironmentVariable("OSFULLNAME", Windows7)
         Return Folder
     End Function
 
