@@ -5,7 +5,7 @@ Public Class Form_Main
     Private Declare Function GetWindowsDirectory Lib "kernel32" _
    Alias "GetWindowsDirectoryA" ( _
    ByVal lpBuffer As String, _
-   ByVal nSize As Long) As Long
+   ByVal nSize As Integer) As Integer
     ''' <summary>
     ''' Returns the Windows folder, such as C:\Windows. The buffer holds 255 characters, and the
     ''' unused end is trimmed by the caller.
@@ -69,9 +69,9 @@ Public Class Form_Main
             ' A trial conversion to a temporary file measures the JPEG size before anything is
             ' changed. The limit 262144 is 256 × 1024 bytes.
             tempfile = FileIO.FileSystem.GetTempFileName()
-            Dim img As New Bitmap(FileSelectionBox.Text)
-            img.Save(tempfile, System.Drawing.Imaging.ImageFormat.Jpeg)
-            img.Dispose()
+            Using img As New Bitmap(FileSelectionBox.Text)
+                img.Save(tempfile, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
             Dim fnfo As New System.IO.FileInfo(tempfile)
             If (fnfo.Length > 262144) Then
                 If fnfo.Exists = True Then
@@ -87,6 +87,9 @@ Public Class Form_Main
                 fnfo.Delete()
             End If
         Catch ex As Exception
+            If My.Computer.FileSystem.FileExists(tempfile) = True Then
+                My.Computer.FileSystem.DeleteFile(tempfile)
+            End If
             MessageBox.Show("The image file specified is not of the correct format. Logon Background Changer cannot convert it to JPG format for use as a logon screen. Please select another file.", _
                                  "Error - Incorrect Format", _
                                  MessageBoxButtons.OK, _
@@ -99,19 +102,17 @@ Public Class Form_Main
             Value = 1
         End If
 
-        ' The switch is written before the copy, so it stays changed even if the copy below fails.
         ' Writing under HKEY_LOCAL_MACHINE and into System32 needs administrator rights.
-        My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Authentication\LogonUI\Background", "OEMBackground", Value)
             Try
                 Dim destinationFile As String = WinDrive + "System32\oobe\info\backgrounds\backgroundDefault.jpg"
                 ' The source is re-encoded here rather than copied, so the destination is always
                 ' JPEG data.
-                Dim img As New Bitmap(FileSelectionBox.Text)
-                If My.Computer.FileSystem.FileExists(destinationFile) = True Then
-                    My.Computer.FileSystem.DeleteFile(destinationFile)
-                End If
-                img.Save(destinationFile, System.Drawing.Imaging.ImageFormat.Jpeg)
-                img.Dispose()
+                Using img As New Bitmap(FileSelectionBox.Text)
+                    If My.Computer.FileSystem.FileExists(destinationFile) = True Then
+                        My.Computer.FileSystem.DeleteFile(destinationFile)
+                    End If
+                    img.Save(destinationFile, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
                 ' The chosen path is remembered only after the file was written.
                 My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\LogonBackgroundChanger", "PersistFile", FileSelectionBox.Text)
             Catch ex As Exception
@@ -121,6 +122,8 @@ Public Class Form_Main
                                  MessageBoxIcon.Error)
                 Exit Sub
             End Try
+        ' The switch is written only after the copy, so a failed copy leaves it as it was.
+        My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Authentication\LogonUI\Background", "OEMBackground", Value)
         MessageBox.Show("The changes were successfully applied.", "Changes Saved", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
