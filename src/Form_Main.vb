@@ -23,7 +23,7 @@ Public Class Form_Main
     Private Sub ButtonApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonApply.Click
         Dim Value As Integer = 0
         Dim result As DialogResult
-        Dim WinDrive As String
+        Dim WinDir As String
 
         If My.Computer.Info.OSFullName.StartsWith("Microsoft Windows 7") <> True Then
             MessageBox.Show("You must be running Microsoft Windows 7 in order to use this program", _
@@ -36,13 +36,13 @@ Public Class Form_Main
         Dim Path As String = GetPath.Trim()
         ' Strips trailing null characters and adds a backslash so that subfolder names can be
         ' appended directly. For example, "C:\Windows" becomes "C:\Windows\".
-        WinDrive = (Path.TrimEnd(vbNullChar)) & "\"
+        WinDir = (Path.TrimEnd(vbNullChar)) & "\"
         ' The backgrounds folder must exist before the image is saved into it further down.
-        If My.Computer.FileSystem.DirectoryExists(WinDrive + "System32\oobe\info") = False Then
-            My.Computer.FileSystem.CreateDirectory(WinDrive + "System32\oobe\info")
+        If My.Computer.FileSystem.DirectoryExists(WinDir + "System32\oobe\info") = False Then
+            My.Computer.FileSystem.CreateDirectory(WinDir + "System32\oobe\info")
         End If
-        If My.Computer.FileSystem.DirectoryExists(WinDrive + "System32\oobe\info\backgrounds") = False Then
-            My.Computer.FileSystem.CreateDirectory(WinDrive + "System32\oobe\info\backgrounds")
+        If My.Computer.FileSystem.DirectoryExists(WinDir + "System32\oobe\info\backgrounds") = False Then
+            My.Computer.FileSystem.CreateDirectory(WinDir + "System32\oobe\info\backgrounds")
         End If
         ' Both answers return without applying, so after browsing the user has to press Apply
         ' again.
@@ -104,7 +104,7 @@ Public Class Form_Main
 
         ' Writing under HKEY_LOCAL_MACHINE and into System32 needs administrator rights.
             Try
-                Dim destinationFile As String = WinDrive + "System32\oobe\info\backgrounds\backgroundDefault.jpg"
+                Dim destinationFile As String = WinDir + "System32\oobe\info\backgrounds\backgroundDefault.jpg"
                 ' The source is re-encoded here rather than copied, so the destination is always
                 ' JPEG data.
                 Using img As New Bitmap(FileSelectionBox.Text)
