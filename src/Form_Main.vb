@@ -33,10 +33,9 @@ Public Class Form_Main
             Exit Sub
         End If
 
-        Dim Path As String = GetPath.Trim()
         ' Strips trailing null characters and adds a backslash so that subfolder names can be
         ' appended directly. For example, "C:\Windows" becomes "C:\Windows\".
-        WinDir = (Path.TrimEnd(vbNullChar)) & "\"
+        WinDir = GetPath.Trim().TrimEnd(vbNullChar) & "\"
         ' The backgrounds folder must exist before the image is saved into it further down.
         If My.Computer.FileSystem.DirectoryExists(WinDir + "System32\oobe\info") = False Then
             My.Computer.FileSystem.CreateDirectory(WinDir + "System32\oobe\info")
